@@ -1,6 +1,9 @@
 Option Explicit On
 Module Module1
-    Public Declare Sub Sleep Lib "kernel32.dll" (ByVal dwMilliseconds As Long)
+    Public Sub Sleep(ByVal dwMilliseconds As Long)
+        Threading.Thread.Sleep(dwMilliseconds)
+    End Sub
+
     Public WithEvents moRS232 As Rs232
     Public Const encStr As String = "Officina Esempio s.a.s."
     Public Const AppName As String = "RT360iso"
