@@ -83,10 +83,10 @@ Public Class AutoUpdate
         On Error Resume Next
         Dim x As Integer, a As String, esito As String
         For x = Len(path) - 1 To 1 Step -1
-            If Mid(path, x, 1) = "\" Then Exit For
+            If Mid(path, x, 1) = IO.Path.DirectorySeparatorChar Then Exit For
         Next
         a = Mid(path, x)
-        esito = Replace(a, "\", "")
+        esito = Replace(a, IO.Path.DirectorySeparatorChar, "")
         Return esito
     End Function
 
