@@ -25,15 +25,19 @@ Public Class AutoUpdate
         PB1.Value = 0
         Timer1.Enabled = True
         endprogress = False
-        HTTP.HttpDownload(updateloc, "rt360update.dat")
-        HTTP.HttpDownload("http://www.updates.example/autoupdate/updater.exe", "updater.exe")
+        If Not HTTP.HttpDownload(updateloc, "rt360update.dat") OrElse Not HTTP.HttpDownload("http://www.updates.example/autoupdate/updater.exe", "updater.exe") Then
+            Timer1.Enabled = False
+            Label1.Text = "Errore durante il download dei files"
+            Button2.Enabled = True
+            Exit Sub
+        End If
         endprogress = True
         Do Until PB1.Value = 100
             Application.DoEvents()
         Loop
         Dim cmd As String
         cmd = OttieniPath(Application.ExecutablePath) & "updater.exe"
-        Shell(cmd & " RT360.exe rt360update.dat rt360", AppWinStyle.NormalFocus)
+        Shell(Chr(34) & cmd & Chr(34) & " RT360.exe rt360update.dat rt360", AppWinStyle.NormalFocus)
     End Sub
 
     Private Sub AutoUpdate_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load

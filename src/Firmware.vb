@@ -30,9 +30,10 @@ Public Class Firmware
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        ' Every error is skipped, so the buttons and progress bar at the end are always restored.
+        ' Every error is skipped, so the buttons and progress bar at the end are always restored; the
+        ' upload stops at the first parameter that is not written.
         On Error Resume Next
-        Dim table(,) As Object, eof As Integer, parameter As Object, i As Short, Data As String, version As String, n As Integer
+        Dim table(,) As Object, eof As Integer, parameter As Object, i As Short, Data As String, version As String, n As Integer, k As Integer = -1
         Dim str As Object
 
         Button1.Enabled = False
@@ -57,10 +58,11 @@ Public Class Firmware
                 ' "checksum=35".
                 n += str(1)
                 ' Preserve can only resize the last dimension, so parameters grow along the second
-                ' index.
-                ReDim Preserve table(1, i)
-                table(0, i) = str(0)
-                table(1, i) = str(1)
+                ' index, k counting the parameters alone.
+                k += 1
+                ReDim Preserve table(1, k)
+                table(0, k) = str(0)
+                table(1, k) = str(1)
             End If
         Next
         If eof <> n Or version <> "RT360iso" Then
@@ -69,11 +71,11 @@ Public Class Firmware
             ' Value runs from 0 to UBound, so the bar ends full.
             PB1.Maximum = UBound(table, 2)
             For i = 0 To UBound(table, 2)
-                SetParam(table(0, i), table(1, i), 1, True)
+                If Not SetParam(table(0, i), table(1, i), 1, True) Then Exit For
                 PB1.Value = i
 
             Next
-            MsgBox("Upload completato")
+            If i > UBound(table, 2) Then MsgBox("Upload completato")
         End If
         Button1.Enabled = True
         Button2.Enabled = True

@@ -4,12 +4,14 @@ Module HTTP
     Private filename, url As String, querystring As Object, result As String
 
     ''' <summary>
-    ''' Blocks the caller until the download thread finishes, while still pumping UI messages.
+    ''' Blocks the caller until the download thread finishes, while still pumping UI messages, and
+    ''' tells whether the file was downloaded.
     ''' </summary>
-    Public Sub HttpDownload(ByVal u As String, ByVal f As String)
+    Public Function HttpDownload(ByVal u As String, ByVal f As String) As Boolean
         url = u
         filename = f
         busy = True
+        downloaded = False
         Dim t As New Threading.ThreadStart(AddressOf asyncDownload)
         Dim thread As New Threading.Thread(t)
         thread.Start()
@@ -18,10 +20,11 @@ Module HTTP
             Sleep(10)
             System.Windows.Forms.Application.DoEvents()
         Loop
+        Return downloaded
 
-    End Sub
+    End Function
 
-    Private busy, busy2 As Boolean
+    Private busy, busy2, downloaded As Boolean
 
     Private Sub asyncDownload()
         Dim wbClient As System.Net.WebClient = New System.Net.WebClient
@@ -31,6 +34,7 @@ Module HTTP
         Try
 
             wbClient.DownloadFile(url, filename)
+            downloaded = True
         Catch ex As Exception
             MsgBox("Errore durante il download dei files")
         End Try
@@ -84,6 +88,7 @@ Module HTTP
         busy2 = False
 ' Success also falls through this label, so busy2 is cleared on every path.
 error_handler:
+        If Not wbStream Is Nothing Then wbStream.Close()
         busy2 = False
         Exit Sub
     End Sub
@@ -106,7 +111,7 @@ error_handler:
                         TempAns = TempAns & "%" & Hex(32)
                     End If
                 Case Else
-                    TempAns = TempAns & "%" & Format(Hex(Asc(Mid(StringToEncode, CurChr, 1))), "00")
+                    TempAns = TempAns & "%" & Right("0" & Hex(Asc(Mid(StringToEncode, CurChr, 1))), 2)
             End Select
 
             CurChr = CurChr + 1

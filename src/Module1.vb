@@ -154,7 +154,7 @@ Module Module1
 
                     t -= 1
 
-                    If t = 0 Then MsgBox("Errore durante la lettura") : Exit Sub
+                    If t = 0 Then MsgBox("Errore durante la lettura") : done = True : Exit Sub
 
                     ' Each mismatch lengthens the pause by 30 ms. With delay 50 and del 120, the
                     ' waits are 170, 200, 230 ms and so on.
@@ -240,7 +240,7 @@ Module Module1
 
     End Function
 
-    Public Sub SetParam(ByVal param As Integer, ByVal valore As Integer, ByVal id As Integer, Optional ByVal sec As Boolean = False)
+    Public Function SetParam(ByVal param As Integer, ByVal valore As Integer, ByVal id As Integer, Optional ByVal sec As Boolean = False) As Boolean
         Dim i, casa As Integer
         Dim s As String
         If omni Then
@@ -265,7 +265,7 @@ Module Module1
 
                 If r = valore Then Exit Do
                 i = i - 1
-                If i = 0 Then MsgBox("Errore in fase di scrittura", MsgBoxStyle.Critical) : Exit Sub
+                If i = 0 Then MsgBox("Errore in fase di scrittura", MsgBoxStyle.Critical) : Exit Function
             Else : Exit Do
             End If
 
@@ -274,9 +274,9 @@ Module Module1
         Application.DoEvents()
         s = moRS232.InputStreamString
         s = ""
+        SetParam = True
 
-
-    End Sub
+    End Function
 
     Public Sub OpenPort(ByVal port As Integer, Optional ByVal br As Integer = 2400)
         On Error Resume Next
@@ -360,7 +360,7 @@ Module Module1
 
     Public Function SaveTextToFile(ByVal strData As String,
     ByVal FullPath As String,
-    Optional ByVal ErrInfo As String = "") As Boolean
+    Optional ByRef ErrInfo As String = "") As Boolean
         Dim bAns As Boolean = False
         Dim objReader As System.IO.StreamWriter
         Try

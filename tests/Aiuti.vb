@@ -59,3 +59,44 @@ Public Class Caricabatterie
         Ferma(socat)
     End Sub
 End Class
+
+''' <summary>
+''' A line on COM43 whose far end answers every frame, but each read with another value (1, 2, 1...),
+''' so no two reads agree and no written value reads back.
+''' </summary>
+Public Class LineaDisturbata
+    Implements IDisposable
+    Public Const Porta As Integer = 43
+    Private ReadOnly socat As Process
+
+    Public Sub New()
+        socat = Avvia("socat", "pty,raw,echo=0,link=COM43 pty,raw,echo=0,link=disturbo43")
+        Threading.Thread.Sleep(500)
+        Dim risposte As New Threading.Thread(AddressOf Rispondi) With {.IsBackground = True}
+        risposte.Start()
+    End Sub
+
+    Private Sub Rispondi()
+        Try
+            Dim porta As New IO.FileStream("disturbo43", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite, 1)
+            Dim risposta As New IO.FileStream("disturbo43", IO.FileMode.Open, IO.FileAccess.Write, IO.FileShare.ReadWrite, 1)
+            Dim valore As Byte = 1
+            Do
+                Dim b As Integer = porta.ReadByte()
+                If b < 0 Then Exit Do
+                Dim f(If(b >= 64, 5, 3)) As Byte
+                For i As Integer = 1 To f.Length - 1
+                    f(i) = CByte(porta.ReadByte())
+                Next
+                If b < 64 Then f(3) = valore : valore = 3 - valore
+                risposta.Write(f, 0, f.Length)
+                risposta.Flush()
+            Loop
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Ferma(socat)
+    End Sub
+End Class

@@ -59,6 +59,12 @@ Public Class AutoUpdateTests
                 Assert.Empty(testi)
                 Assert.Equal("Versione 101" & vbCrLf & New IO.FileInfo(dat).Length & " bytes", a.Label1.Text)
                 Assert.True(a.Button2.Enabled)
+                ' A download that fails starts nothing, and the button allows another try.
+                Dim updater As String = IO.Path.Combine(IO.Path.GetDirectoryName(dat), "updater.exe")
+                IO.File.Delete(updater)
+                Assert.Equal({"Errore durante il download dei files"}, Messaggi(Sub() a.Button2.PerformClick()))
+                Assert.True(a.Button2.Enabled)
+                IO.File.Copy(IO.Path.Combine(Stubs, "bin/updater/net48/updater.exe"), updater)
                 a.Button2.PerformClick()
             End Using
         Finally

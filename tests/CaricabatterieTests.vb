@@ -101,6 +101,11 @@ Public Class CaricabatterieTests
         Assert.Equal(120, GetParam(136, Id))
         Assert.Equal(45, GetParam(137, Id))
         Assert.Equal(210, GetParam(138, Id))
+        ' With the version line first, the parameters alone are written: register 0 keeps its value.
+        SetParam(0, 3, Id, True)
+        Assert.Equal({"Upload completato"}, Carica(Firmware("versione=RT360iso" & vbCrLf & "140=7" & vbCrLf & "checksum=7")))
+        Assert.Equal(7, GetParam(140, Id))
+        Assert.Equal(3, GetParam(0, Id))
     End Sub
 
     <Fact>
@@ -112,6 +117,15 @@ Public Class CaricabatterieTests
             Assert.Equal({"Il file selezionato non è valido"}, Carica(Firmware(testo)))
             Assert.Equal(1, GetParam(139, Id))
         Next
+    End Sub
+
+    <Fact>
+    Public Sub LineaDisturbata_LetturaVerificataEUploadSiFermano()
+        Using l As New LineaDisturbata
+            OpenPort(LineaDisturbata.Porta)
+            Assert.Equal({"Errore durante la lettura"}, Messaggi(Sub() Assert.Throws(Of InvalidCastException)(Function() GetParam(NG3.Timer_Sec, Id, 0, True))))
+            Assert.Equal({"Errore in fase di scrittura"}, Carica(Firmware("136=120" & vbCrLf & "versione=RT360iso" & vbCrLf & "checksum=120")))
+        End Using
     End Sub
 
 End Class
