@@ -29,6 +29,15 @@ Module Aiuti
         Return Process.Start(New ProcessStartInfo(programma, argomenti) With {.UseShellExecute = False})
     End Function
 
+    ''' <summary>Starts a socat pty pair, linked as COM{porta} and altro in the current folder, and waits for both links.</summary>
+    Function Linea(ByVal porta As Integer, ByVal altro As String) As Process
+        Linea = Avvia("socat", "pty,raw,echo=0,link=COM" & porta & " pty,raw,echo=0,link=" & altro)
+        Dim limite As Date = Now.AddSeconds(10)
+        Do Until (IO.File.Exists("COM" & porta) And IO.File.Exists(altro)) Or Now > limite
+            Threading.Thread.Sleep(50)
+        Loop
+    End Function
+
     Sub Ferma(ByVal p As Process)
         If Not p.HasExited Then p.Kill()
         p.WaitForExit()
@@ -45,11 +54,7 @@ Public Class Caricabatterie
     Private ReadOnly socat, charger As Process
 
     Public Sub New()
-        socat = Avvia("socat", "pty,raw,echo=0,link=COM41 pty,raw,echo=0,link=charger41")
-        Dim limite As Date = Now.AddSeconds(10)
-        Do Until (IO.File.Exists("COM41") And IO.File.Exists("charger41")) Or Now > limite
-            Threading.Thread.Sleep(50)
-        Loop
+        socat = Linea(Porta, "charger41")
         charger = Avvia("Charger", "charger41 " & IO.Path.Combine(Stubs, "charger.txt"))
         Threading.Thread.Sleep(1000)
     End Sub
@@ -70,8 +75,7 @@ Public Class LineaDisturbata
     Private ReadOnly socat As Process
 
     Public Sub New()
-        socat = Avvia("socat", "pty,raw,echo=0,link=COM43 pty,raw,echo=0,link=disturbo43")
-        Threading.Thread.Sleep(500)
+        socat = Linea(Porta, "disturbo43")
         Dim risposte As New Threading.Thread(AddressOf Rispondi) With {.IsBackground = True}
         risposte.Start()
     End Sub

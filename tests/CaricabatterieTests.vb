@@ -22,9 +22,8 @@ Public Class CaricabatterieTests
 
     <Fact>
     Public Sub Connetti_SenzaCaricabatterie_DaUnMessaggio()
-        Dim socat As Process = Avvia("socat", "pty,raw,echo=0,link=COM42 pty,raw,echo=0,link=vuoto42")
+        Dim socat As Process = Linea(42, "vuoto42")
         Try
-            Threading.Thread.Sleep(500)
             Dim f As Form1 = Nothing
             Dim testi As List(Of String) = Messaggi(Sub() f = Connetti(42))
             Assert.Equal({"Il caricabatterie non risponde sulla porta COM42"}, testi)
