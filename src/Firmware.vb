@@ -71,7 +71,7 @@ Public Class Firmware
             ' Value runs from 0 to UBound, so the bar ends full.
             PB1.Maximum = UBound(table, 2)
             For i = 0 To UBound(table, 2)
-                If Not SetParam(table(0, i), table(1, i), 1, True) Then Exit For
+                If Not SetParam(table(0, i), table(1, i), Id, True) Then Exit For
                 PB1.Value = i
 
             Next

@@ -73,15 +73,15 @@ Module Module1
 
     Public Function getserial() As String
         getserial = ""
-        getserial &= Chr(GetParam(6, 1, delay))
+        getserial &= Chr(GetParam(6, Id, delay))
         Application.DoEvents()
-        getserial &= Chr(GetParam(7, 1, delay))
+        getserial &= Chr(GetParam(7, Id, delay))
         Application.DoEvents()
-        getserial &= Chr(GetParam(8, 1, delay))
+        getserial &= Chr(GetParam(8, Id, delay))
         Application.DoEvents()
-        getserial &= Chr(GetParam(9, 1, delay))
+        getserial &= Chr(GetParam(9, Id, delay))
         Application.DoEvents()
-        getserial &= Chr(GetParam(10, 1, delay))
+        getserial &= Chr(GetParam(10, Id, delay))
         Application.DoEvents()
     End Function
 
@@ -188,7 +188,7 @@ Module Module1
             Sleep(200)
             ' Write frame: address byte 64 + casa + id, register, value, sent twice (6 bytes).
             ' Register 201 selects the memory page.
-            moRS232.Write(Chr(64 + casa + id) & Chr(201) & Chr(offset) & Chr(64 + casa + id) & Chr(201) & Chr(offset))
+            moRS232.Write(Chr(64 + casa + id) & Chr(NG3.DRW) & Chr(offset) & Chr(64 + casa + id) & Chr(NG3.DRW) & Chr(offset))
             Sleep(200)
             moRS232.Read(6)
 
@@ -229,7 +229,7 @@ Module Module1
         ' Reads up to 16 characters from registers 48 to 63 and stops at the first zero byte.
         Do
             Sleep(delay + del)
-            moRS232.Write(Chr(32 + casa + id) & Chr(48 + offset) & Chr(48 + offset) & Chr(0))
+            moRS232.Write(Chr(32 + casa + id) & Chr(NG3.Nome + offset) & Chr(NG3.Nome + offset) & Chr(0))
             moRS232.Read(4)
             Dim r As String = Right(moRS232.InputStreamString, 1)
             If Asc(r) = 0 Then Exit Function
