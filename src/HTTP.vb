@@ -95,7 +95,7 @@ error_handler:
 
     Public Function URLEncode(ByVal StringToEncode As String,
     Optional ByVal UsePlusRatherThanHexForSpace As Boolean = False) As String
-        Dim a As Integer, TempAns As String, CurChr As Integer
+        Dim TempAns As String, CurChr As Integer
 
         CurChr = 1
         Do Until CurChr - 1 = Len(StringToEncode)

@@ -23,7 +23,7 @@ Module Module1
     Public Turno As Integer = 255
 
     Public Function DownloadConf(ByVal id) As String
-        Dim i, j As Integer, prima, secondo As String, conf As String
+        Dim j As Integer, prima, secondo As String, conf As String
         Dim casa As Integer
 
         If omni Then
@@ -108,7 +108,6 @@ Module Module1
         p4 = sec
         done = False
         thread.Start()
-        Dim iii As Integer = 0
         ' Pumps messages while the worker talks to the port, so the form keeps repainting.
         Do Until done
 
@@ -172,7 +171,7 @@ Module Module1
 
     Public Function GetMemDump(ByVal id As Integer, ByVal fo As Object) As String
         Dim group As Integer
-        Dim offset, i, casa As Integer
+        Dim offset, casa As Integer
         Dim inps As String
         If omni Then
             casa = 16
@@ -216,7 +215,7 @@ Module Module1
 
     Public Function GetDesc(id As Integer, Optional del As Integer = 0) As String
         Dim offset As Integer
-        Dim i, casa As Integer
+        Dim casa As Integer
 
         If omni Then
             casa = 16
@@ -242,7 +241,6 @@ Module Module1
 
     Public Function SetParam(ByVal param As Integer, ByVal valore As Integer, ByVal id As Integer, Optional ByVal sec As Boolean = False) As Boolean
         Dim i, casa As Integer
-        Dim s As String
         If omni Then
             casa = 16
         Else
@@ -272,8 +270,6 @@ Module Module1
         Loop
 
         Application.DoEvents()
-        s = moRS232.InputStreamString
-        s = ""
         SetParam = True
 
     End Function

@@ -17,12 +17,11 @@ Module Registry
 
     Public Function ReadKey(ByVal Value As String, Optional ByVal def As String = "") As String
         On Error Resume Next
-        Dim oShell, k
+        Dim oShell
         oShell = CreateObject("wscript.shell")
-        k = oShell.RegRead(Value)
-        ReadKey = k
-        ' A failed read leaves k empty, so a missing value and a stored empty string both return
-        ' def.
+        ReadKey = oShell.RegRead(Value)
+        ' A failed read leaves ReadKey empty, so a missing value and a stored empty string both
+        ' return def.
         If ReadKey = "" Then ReadKey = def
     End Function
 
