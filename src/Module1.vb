@@ -102,10 +102,10 @@ Module Module1
         Dim t As New Threading.ThreadStart(AddressOf getdata)
         Dim thread As New Threading.Thread(t)
         result = ""
-        p1 = param
-        p2 = id
-        p3 = del
-        p4 = sec
+        argParam = param
+        argId = id
+        argDel = del
+        argSec = sec
         done = False
         thread.Start()
         ' Pumps messages while the worker talks to the port, so the form keeps repainting.
@@ -118,14 +118,14 @@ Module Module1
         GetParam = CInt(result)
 
     End Function
-    Private result, p1, p2, p3, p4 As Object
+    Private result, argParam, argId, argDel, argSec As Object
     Private done As Boolean
 
     Private Sub getdata()
-        Dim param As Object = p1
-        Dim id As Object = p2
-        Dim del As Object = p3
-        Dim sec As Object = p4
+        Dim param As Object = argParam
+        Dim id As Object = argId
+        Dim del As Object = argDel
+        Dim sec As Object = argSec
         Dim valore As Integer
         Dim casa As Integer
         Dim t As Integer
