@@ -33,7 +33,7 @@ Public Class Firmware
         ' Every error is skipped, so the buttons and progress bar at the end are always restored; the
         ' upload stops at the first parameter that is not written.
         On Error Resume Next
-        Dim table(,) As Object, eof As Integer, parameter As Object, i As Short, Data As String, version As String, n As Integer, k As Integer = -1
+        Dim table(,) As Object, checksum As Integer, lines As Object, i As Short, Data As String, version As String, n As Integer, k As Integer = -1
         Dim str As Object
 
         Button1.Enabled = False
@@ -44,11 +44,11 @@ Public Class Firmware
         FileClose(1)
         Data = Crypto.Decrypt(Data, "Fabrikam Devices Ltd.")
         ReDim table(1, 1)
-        parameter = Split(Data, vbCrLf)
-        For i = 0 To UBound(parameter)
-            str = Split(parameter(i), "=")
+        lines = Split(Data, vbCrLf)
+        For i = 0 To UBound(lines)
+            str = Split(lines(i), "=")
             If str(0) = "checksum" Then
-                eof = str(1)
+                checksum = str(1)
                 ' Lines after the checksum are neither summed nor uploaded.
                 Exit For
             ElseIf str(0) = "versione" Then
@@ -65,7 +65,7 @@ Public Class Firmware
                 table(1, k) = str(1)
             End If
         Next
-        If eof <> n Or version <> "RT360iso" Then
+        If checksum <> n Or version <> "RT360iso" Then
             MsgBox("Il file selezionato non è valido")
         Else
             ' Value runs from 0 to UBound, so the bar ends full.
