@@ -1,8 +1,9 @@
 Imports RT360
 
 ''' <summary>
-''' Jobs 7 and 8 against the update server stand-in, reached as through http_proxy. The runner runs
-''' from this folder, so the downloads and updater.exe land beside Application.ExecutablePath.
+''' The update search and the download and install against the update server stand-in, reached as
+''' through http_proxy. The runner runs from this folder, so the downloads and updater.exe land
+''' beside Application.ExecutablePath.
 ''' </summary>
 Public Class AutoUpdateTests
     Private Const Proxy As Integer = 18090
