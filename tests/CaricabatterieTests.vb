@@ -1,6 +1,9 @@
 Imports RT360
 
-''' <summary>Connect, configuration, memory dump, parameter writes and the firmware upload against the charger stand-in, through Form1 and the Firmware dialog.</summary>
+''' <summary>
+''' Connect, configuration, memory dump, parameter writes and the firmware upload against the charger
+''' stand-in, through Form1 and the Firmware dialog.
+''' </summary>
 Public Class CaricabatterieTests
     Implements IClassFixture(Of Caricabatterie)
 
